@@ -32,6 +32,7 @@ Public Class Form1
         Dim strSql As String = "Select [AgentDomain] from [Qz_AgentSet] Where [AgentDomain]<>'' And [AgentDomain] Is Not Null"
         Dim cn As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dbpath.Text & ";Persist Security Info=true")
         Dim cmd As New OleDbCommand(strSql, cn)
+        On Error Resume Next
         cn.Open()
         Dim dr As OleDbDataReader
 
@@ -41,6 +42,7 @@ Public Class Form1
             MsgBox("数据库路径不正确")
             Exit Sub
         End If
+        On Error GoTo 0
 
         ' Spaces anywhere are removed, so "a.com, b.com" becomes "a.com,b.com".
         newdomain = Replace(Trim(sitedomain.Text), " ", "")
