@@ -39,6 +39,7 @@ Public Class Form1
         Dim doldmain, newdomain, noexistdomain As String
         dr = cmd.ExecuteReader
         If Err.Number <> 0 Then
+            cn.Close()
             MsgBox("数据库路径不正确")
             Exit Sub
         End If
@@ -59,6 +60,8 @@ Public Class Form1
                 newdomain = doldmain & "," & newdomain
             End If
         Loop
+        dr.Close()
+        cn.Close()
 
         If newdomain = "" Then
             MsgBox("无绑定数据")
@@ -78,8 +81,9 @@ Public Class Form1
         Dim iis_root As Object
         ' The site's bindings are overwritten with a placeholder and saved first, so CheckDomain,
         ' which scans every site including this one, does not count this site's old domains as
-        ' conflicts.
+        ' conflicts. They are kept in oldbindings and put back where the binding fails.
         iis_root = GetObject("IIS://localhost/w3svc/" & zhukongid.Text)
+        Dim oldbindings As Object = iis_root.ServerBindings
 
         '将原来域名附加清空
 
@@ -105,6 +109,8 @@ Public Class Form1
             If newdomain <> "" Then
                 newdomain = Strings.Right(newdomain, Len(newdomain) - 1)
             Else
+                iis_root.ServerBindings = oldbindings
+                iis_root.SetInfo()
                 MsgBox("绑定失败，域名有冲突")
                 Exit Sub
             End If
@@ -113,18 +119,17 @@ Public Class Form1
 
             If InStr(newdomain, ",") <> 0 Then
                 domainarray = Split(newdomain, ",", , CompareMethod.Binary)
-                noexistdomain = "," & newdomain & ","
+                noexistdomain = ","
 
                 For lp1 = 0 To UBound(domainarray)
 
-                    ' The split gives more than two parts only when ",domain," occurs at least
-                    ' twice.
+                    ' The split gives one part only when ",domain," is not kept yet.
                     lp_array = Split(noexistdomain, "," & domainarray(lp1) & ",")
 
-                    If UBound(lp_array) > 1 Then
+                    If UBound(lp_array) = 0 Then
 
-                        ' Every copy is replaced, so ",a,b,a," becomes ",b,".
-                        noexistdomain = Replace(noexistdomain, "," & domainarray(lp1) & ",", ",")
+                        ' Only the first copy is kept, so "a,b,a" becomes ",a,b,".
+                        noexistdomain = noexistdomain & domainarray(lp1) & ","
 
                     End If
                 Next
@@ -165,7 +170,12 @@ Public Class Form1
             End If
         Else
 
-            ' A single domain is bound without a CheckDomain lookup.
+            If CheckDomain(":80:" & newdomain) = False Then
+                iis_root.ServerBindings = oldbindings
+                iis_root.SetInfo()
+                MsgBox("绑定失败，域名有冲突")
+                Exit Sub
+            End If
             iis_root.ServerBindings = ":80:" & newdomain
         End If
 

@@ -6,6 +6,8 @@ Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
         Friend ReadOnly Connection As Common.DbConnection = Common.DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
+        ' Its commands, which SQLite needs disposed before Close lets go of the file as Jet does.
+        Friend ReadOnly Commands As New List(Of Common.DbCommand)
 
         Public Sub New(ByVal connectionString As String)
             Dim jet As New Common.DbConnectionStringBuilder With {.ConnectionString = connectionString}
@@ -19,6 +21,11 @@ Namespace Global.System.Data.OleDb
         Public Sub Open()
             Connection.Open()
         End Sub
+
+        Public Sub Close()
+            Commands.ForEach(Sub(command) command.Dispose())
+            Connection.Close()
+        End Sub
     End Class
 
     Public Class OleDbCommand
@@ -26,6 +33,7 @@ Namespace Global.System.Data.OleDb
 
         Public Sub New(ByVal commandText As String, ByVal connection As OleDbConnection)
             Command = connection.Connection.CreateCommand()
+            connection.Commands.Add(Command)
             Command.CommandText = commandText
         End Sub
 
@@ -44,6 +52,10 @@ Namespace Global.System.Data.OleDb
         Public Function Read() As Boolean
             Return Reader.Read()
         End Function
+
+        Public Sub Close()
+            Reader.Close()
+        End Sub
 
         Default Public ReadOnly Property Item(ByVal name As String) As Object
             Get

@@ -37,7 +37,7 @@ Public Class BindTests
     Public Sub BindsAgentAndMainDomainsFreeOnOtherSites()
         Database("Agent1.com", "taken.com", "n+o+t+h+i+n+g.com", "", Nothing, "agent2.com", "agent1.com", "other.com")
         Assert.Equal({"恭喜，绑定成功，建议您保存一下配置"}, Bind("1", "main.com, www.main.com", DbFile))
-        Assert.Equal({"1 :80:other.com :80:agent2.com :80:main.com :80:www.main.com"}.Concat(OtherSites), IO.File.ReadAllLines(SitesFile))
+        Assert.Equal({"1 :80:other.com :80:agent1.com :80:agent2.com :80:main.com :80:www.main.com"}.Concat(OtherSites), IO.File.ReadAllLines(SitesFile))
     End Sub
 
     <Fact>
@@ -57,12 +57,13 @@ Public Class BindTests
     Public Sub EveryDomainTakenIsAConflict()
         Database("taken.com")
         Assert.Equal({"绑定失败，域名有冲突"}, Bind("1", "TAKEN.com", DbFile))
+        Assert.Equal({"1 :80:old.com"}.Concat(OtherSites), IO.File.ReadAllLines(SitesFile))
     End Sub
 
     <Fact>
-    Public Sub OneMainDomainAndNoRowsIsBoundWithoutLookup()
+    Public Sub OneMainDomainAndNoRowsIsBound()
         Database()
-        Assert.Equal({"恭喜，绑定成功，建议您保存一下配置"}, Bind("1", "taken.com", DbFile))
-        Assert.Equal({"1 :80:taken.com"}.Concat(OtherSites), IO.File.ReadAllLines(SitesFile))
+        Assert.Equal({"恭喜，绑定成功，建议您保存一下配置"}, Bind("1", "new.com", DbFile))
+        Assert.Equal({"1 :80:new.com"}.Concat(OtherSites), IO.File.ReadAllLines(SitesFile))
     End Sub
 End Class
