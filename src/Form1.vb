@@ -36,7 +36,7 @@ Public Class Form1
         cn.Open()
         Dim dr As OleDbDataReader
 
-        Dim doldmain, newdomain, noexistdomain As String
+        Dim agentdomain, newdomain, noexistdomain As String
         dr = cmd.ExecuteReader
         If Err.Number <> 0 Then
             cn.Close()
@@ -50,14 +50,14 @@ Public Class Form1
 
         Do While dr.Read
 
-            doldmain = dr("AgentDomain")
+            agentdomain = dr("AgentDomain")
 
             ' Rows holding this marker value are never bound.
-            If doldmain <> "n+o+t+h+i+n+g.com" Then
+            If agentdomain <> "n+o+t+h+i+n+g.com" Then
 
                 ' Database domains are prepended, so the main domain stays last. For example, rows
                 ' a.com and b.com with main x.com give "b.com,a.com,x.com".
-                newdomain = doldmain & "," & newdomain
+                newdomain = agentdomain & "," & newdomain
             End If
         Loop
         dr.Close()
