@@ -78,20 +78,20 @@ Public Class Form1
 
         Dim shuzu(1) As Object
 
-        Dim iis_root As Object
+        Dim iis_site As Object
         ' The site's bindings are overwritten with a placeholder and saved first, so CheckDomain,
         ' which scans every site including this one, does not count this site's old domains as
         ' conflicts. They are kept in oldbindings and put back where the binding fails.
-        iis_root = GetObject("IIS://localhost/w3svc/" & zhukongid.Text)
-        Dim oldbindings As Object = iis_root.ServerBindings
+        iis_site = GetObject("IIS://localhost/w3svc/" & zhukongid.Text)
+        Dim oldbindings As Object = iis_site.ServerBindings
 
         '将原来域名附加清空
 
-        iis_root.ServerBindings = ":80:n_o_t_h_i_n_g_c_l_e_a_r_._c_o_m"
-        iis_root.SetInfo()
-        iis_root = Nothing
+        iis_site.ServerBindings = ":80:n_o_t_h_i_n_g_c_l_e_a_r_._c_o_m"
+        iis_site.SetInfo()
+        iis_site = Nothing
 
-        iis_root = GetObject("IIS://localhost/w3svc/" & zhukongid.Text)
+        iis_site = GetObject("IIS://localhost/w3svc/" & zhukongid.Text)
         If InStr(newdomain, ",") <> 0 Then
 
             domainarray = Split(newdomain, ",", , CompareMethod.Binary)
@@ -109,8 +109,8 @@ Public Class Form1
             If newdomain <> "" Then
                 newdomain = Strings.Right(newdomain, Len(newdomain) - 1)
             Else
-                iis_root.ServerBindings = oldbindings
-                iis_root.SetInfo()
+                iis_site.ServerBindings = oldbindings
+                iis_site.SetInfo()
                 MsgBox("绑定失败，域名有冲突")
                 Exit Sub
             End If
@@ -155,32 +155,32 @@ Public Class Form1
 
                     Next
 
-                    iis_root.ServerBindings = shuzu
+                    iis_site.ServerBindings = shuzu
 
                 Else
 
-                    iis_root.ServerBindings = ":80:" & noexistdomain
+                    iis_site.ServerBindings = ":80:" & noexistdomain
 
                 End If
 
             Else
                 If CheckDomain(":80:" & newdomain) = True Then
-                    iis_root.ServerBindings = ":80:" & newdomain
+                    iis_site.ServerBindings = ":80:" & newdomain
                 End If
             End If
         Else
 
             If CheckDomain(":80:" & newdomain) = False Then
-                iis_root.ServerBindings = oldbindings
-                iis_root.SetInfo()
+                iis_site.ServerBindings = oldbindings
+                iis_site.SetInfo()
                 MsgBox("绑定失败，域名有冲突")
                 Exit Sub
             End If
-            iis_root.ServerBindings = ":80:" & newdomain
+            iis_site.ServerBindings = ":80:" & newdomain
         End If
 
-        iis_root.SetInfo()
-        iis_root = Nothing
+        iis_site.SetInfo()
+        iis_site = Nothing
         MsgBox("恭喜，绑定成功，建议您保存一下配置")
 
     End Sub
